@@ -41,10 +41,6 @@ Public Class JobTests
         Next
     End Sub
 
-    Private Shared Function Detail(ByVal pNumber As String, ByVal pDate As String) As String
-        Return ("01 " & pNumber & pDate & "000000012345").PadRight(638)
-    End Function
-
     Private Function Confirm(ByVal pPassword As String) As Form
         Dim lForm As New frmPassword
         lForm.Show()
@@ -124,8 +120,8 @@ Public Class JobTests
     <Fact>
     Public Sub Update_RewritesTheTickedPOInBothFiles()
         Dim lHeaders() As String = {RuleTests.Record("C40315", "10001", "Y"), RuleTests.Record("C40315", "10002", "Y")}
-        Dim lDetails() As String = {"detail file", Detail("10001", "C40315"), Detail("10002", "C40315"),
-            Detail("10001", "C40620"), Detail("10001", "C40315")}
+        Dim lDetails() As String = {"detail file", RuleTests.Detail("10001", "C40315"), RuleTests.Detail("10002", "C40315"),
+            RuleTests.Detail("10001", "C40620"), RuleTests.Detail("10001", "C40315")}
         File.WriteAllLines(HeaderFile, lHeaders)
         File.WriteAllLines(DetailFile, lDetails)
         AllowUnexport = True
@@ -141,7 +137,7 @@ Public Class JobTests
         Assert.True(lForm.IsDisposed)
         Assert.Equal({"1 PO Headers Updated;" & vbCrLf & "2 Detail Records Updated."}, Seen)
         Assert.Equal({RuleTests.Record("C50401", "10001", "N"), lHeaders(1)}, File.ReadAllLines(HeaderFile))
-        Assert.Equal({lDetails(0), Detail("10001", "C50401"), lDetails(2), lDetails(3), Detail("10001", "C50401")},
+        Assert.Equal({lDetails(0), RuleTests.Detail("10001", "C50401"), lDetails(2), lDetails(3), RuleTests.Detail("10001", "C50401")},
             File.ReadAllLines(DetailFile))
         Assert.Equal(lHeaders, File.ReadAllLines(HeaderFile & ".bak"))
         Assert.Equal(lDetails, File.ReadAllLines(DetailFile & ".bak"))

@@ -6,6 +6,10 @@ Public Class RuleTests
         Return ("01101    V00123         " & pDate & Space(21) & pNumber).PadRight(360) & pSent.PadRight(278)
     End Function
 
+    Friend Shared Function Detail(ByVal pNumber As String, ByVal pDate As String) As String
+        Return ("01 " & pNumber & pDate & "000000012345").PadRight(638)
+    End Function
+
     <Fact>
     Public Sub BRDDate_LetterHoldsTheDecade()
         Assert.Equal("C40315", DateToBRDDate(#3/15/2024#))
@@ -37,7 +41,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub PODetail_ReadsNumberAndDate_ShortLineInvalid()
-        Dim lLine As String = ("01 10001C40315000000012345").PadRight(638)
+        Dim lLine As String = Detail("10001", "C40315")
         Dim lDetail As New clsPODetail(lLine)
         Assert.True(lDetail.IsValid)
         Assert.Equal(10001, lDetail.PONumber)
