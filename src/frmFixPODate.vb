@@ -79,15 +79,15 @@ Public Class frmFixPODate
         Dim recordLen As Integer = 0
         Dim po As clsPOInfo
 
-        ' A record ends at CR or LF. With CRLF, the second character meets an empty buffer and is
-        ' skipped, and NUL characters are dropped. Text after the last line break is never parsed.
+        ' A record ends at CR, LF or the end of the file. With CRLF, the second character meets an
+        ' empty buffer and is skipped, and NUL characters are dropped.
         pRecord = New System.Text.StringBuilder
-        Do Until t.EndOfStream
+        Do Until t.EndOfStream And pRecord.Length = 0
             Tr = t.Read()
             Select Case Tr
                 Case 0
                     Continue Do
-                Case 10, 13
+                Case 10, 13, -1
                     If Len(pRecord.ToString) > 0 Then
                         clearing = True
                         recordLen = 0

@@ -146,9 +146,9 @@ Public Class frmSearchResults
 
         tl = 0
 
-        ' Reads one character at a time. NUL characters are dropped and either CR or LF ends a
-        ' line, so a CRLF pair yields one line and empty lines are not written back.
-        While Not StreamIn.EndOfStream
+        ' Reads one character at a time. NUL characters are dropped and CR, LF or the end of the
+        ' file ends a line, so a CRLF pair yields one line and empty lines are not written back.
+        While Not StreamIn.EndOfStream Or tsb.Length > 0
             ch = StreamIn.Read
 
             Select Case ch
@@ -156,7 +156,7 @@ Public Class frmSearchResults
                 Case 0
                     ' skip
 
-                Case 10, 13
+                Case 10, 13, -1
 
                     If Len(tsb.ToString) > 0 Then
 
@@ -197,6 +197,7 @@ Public Class frmSearchResults
                                 DetailCtr = DetailCtr + 1
 
                                 StreamOut.WriteLine(tsbx.ToString)
+                                Exit For
                             Next
                             ' No selected PO matched, so the line goes out as it was read.
                             If Valid = False Then
@@ -299,7 +300,7 @@ Public Class frmSearchResults
 
         tl = 0
 
-        While Not StreamIn.EndOfStream
+        While Not StreamIn.EndOfStream Or tsb.Length > 0
             ch = StreamIn.Read
 
             Select Case ch
@@ -307,7 +308,7 @@ Public Class frmSearchResults
                 Case 0
                     ' skip
 
-                Case 10, 13
+                Case 10, 13, -1
 
                     If Len(tsb.ToString) > 0 Then
 
@@ -356,6 +357,7 @@ Public Class frmSearchResults
 
                                 tsbx.Append(Mid(tstr, 362))
                                 StreamOut.WriteLine(tsbx.ToString)
+                                Exit For
                             Next
                             If Valid = False Then
                                 StreamOut.WriteLine(tsb.ToString)

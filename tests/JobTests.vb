@@ -69,9 +69,10 @@ Public Class JobTests
 
     <Fact>
     Public Sub Search_ListsValidPOsInRange_AndLeavesHeaderFileAsItWas()
-        Dim lLines() As String = {"header file", RuleTests.Record("C40315", "10001", "Y"), RuleTests.Record("C41231", "10002", "N"),
-            RuleTests.Record("C51104", "10003", "N"), RuleTests.Record("C31231", "10004", "N")}
-        File.WriteAllLines(HeaderFile, lLines)
+        Dim lLines() As String = {"header file", RuleTests.Record("C40315", "10001", "Y"), RuleTests.Record("C51104", "10003", "N"),
+            RuleTests.Record("C31231", "10004", "N"), RuleTests.Record("C41231", "10002", "N")}
+        ' The last line has no line break.
+        File.WriteAllText(HeaderFile, String.Join(vbLf, lLines))
         Using lForm As New frmFixPODate
             lForm.Show()
             lForm.dateFrom.Value = #1/1/2024#
@@ -119,15 +120,17 @@ Public Class JobTests
 
     <Fact>
     Public Sub Update_RewritesTheTickedPOInBothFiles()
-        Dim lHeaders() As String = {RuleTests.Record("C40315", "10001", "Y"), RuleTests.Record("C40315", "10002", "Y")}
+        ' PO 10001 is listed twice, and both files end without a line break.
+        Dim lHeaders() As String = {RuleTests.Record("C40315", "10001", "Y"), RuleTests.Record("C40315", "10001", "Y"), RuleTests.Record("C40315", "10002", "Y")}
         Dim lDetails() As String = {"detail file", RuleTests.Detail("10001", "C40315"), RuleTests.Detail("10002", "C40315"),
             RuleTests.Detail("10001", "C40620"), RuleTests.Detail("10001", "C40315")}
-        File.WriteAllLines(HeaderFile, lHeaders)
-        File.WriteAllLines(DetailFile, lDetails)
+        File.WriteAllText(HeaderFile, String.Join(vbLf, lHeaders))
+        File.WriteAllText(DetailFile, String.Join(vbLf, lDetails))
         AllowUnexport = True
 
         Dim lForm As frmSearchResults = ShowResults(lHeaders)
         lForm.TreeView1.Nodes(0).Checked = True
+        lForm.TreeView1.Nodes(1).Checked = True
         ' A click sets CheckState; under Mono, setting Checked raises no CheckStateChanged.
         lForm.chkUpdateDate.CheckState = CheckState.Checked
         lForm.dateUpdateDate.Value = #4/1/2025#
@@ -135,8 +138,8 @@ Public Class JobTests
         lForm.cmdUpdate.PerformClick()
 
         Assert.True(lForm.IsDisposed)
-        Assert.Equal({"1 PO Headers Updated;" & vbCrLf & "2 Detail Records Updated."}, Seen)
-        Assert.Equal({RuleTests.Record("C50401", "10001", "N"), lHeaders(1)}, File.ReadAllLines(HeaderFile))
+        Assert.Equal({"2 PO Headers Updated;" & vbCrLf & "2 Detail Records Updated."}, Seen)
+        Assert.Equal({RuleTests.Record("C50401", "10001", "N"), RuleTests.Record("C50401", "10001", "N"), lHeaders(2)}, File.ReadAllLines(HeaderFile))
         Assert.Equal({lDetails(0), RuleTests.Detail("10001", "C50401"), lDetails(2), lDetails(3), RuleTests.Detail("10001", "C50401")},
             File.ReadAllLines(DetailFile))
         Assert.Equal(lHeaders, File.ReadAllLines(HeaderFile & ".bak"))
