@@ -8,7 +8,7 @@ Public Class frmFixPODate
     ''' Returns False for blank text, text that is not numeric, text that is not a whole number such
     ''' as "1.5", and text longer than 8 characters. "12.0" passes.
     ''' </summary>
-    Private Function IsValidPONumber(ByVal pSource As String) As Object
+    Private Function IsValidPONumber(ByVal pSource As String) As Boolean
         Dim testString As String
         testString = Trim(pSource)
         If testString = "" Then

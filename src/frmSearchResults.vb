@@ -429,7 +429,7 @@ Public Class frmSearchResults
         ' Now, update the PO Detail File.
         tl = UpdateDSTLN(UpdateList)
 
-        MsgBox(CStr(tl2) & " PO Headers Updated;" & ControlChars.CrLf & CStr(tl) & " Detail Records Updated.")
+        MsgBox(tl2 & " PO Headers Updated;" & ControlChars.CrLf & tl & " Detail Records Updated.")
 
         TreeView1.Enabled = True
         chkUpdateDate.Enabled = True

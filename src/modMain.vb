@@ -108,7 +108,7 @@ Module modMain
     End Function
 
 
-    Public Function FixedNaturalNumber(ByVal pValue As Integer, ByVal pDigits As Integer)
+    Public Function FixedNaturalNumber(ByVal pValue As Integer, ByVal pDigits As Integer) As String
         ' Longer numbers are not truncated.
         Return CStr(pValue).PadLeft(pDigits, "0"c)
     End Function
@@ -133,7 +133,7 @@ Module modMain
         Dim lDate As String
         ' Builds "MM/DD/yyyy" from the MMDD digits and the decoded year, e.g. "C40315" gives
         ' "03/15/2024".
-        lDate = Mid(pBRDDate, 3, 2) & "/" & Mid(pBRDDate, 5, 2) & "/" & CStr(lLetter) & Mid(pBRDDate, 2, 1)
+        lDate = Mid(pBRDDate, 3, 2) & "/" & Mid(pBRDDate, 5, 2) & "/" & lLetter & Mid(pBRDDate, 2, 1)
         If Not IsDate(lDate) Then Return False
 
         Return True
@@ -156,13 +156,13 @@ Module modMain
         End Select
 
         Dim lDate As String
-        lDate = Mid(pBRDDate, 3, 2) & "/" & Mid(pBRDDate, 5, 2) & "/" & CStr(lLetter) & Mid(pBRDDate, 2, 1)
+        lDate = Mid(pBRDDate, 3, 2) & "/" & Mid(pBRDDate, 5, 2) & "/" & lLetter & Mid(pBRDDate, 2, 1)
         If Not IsDate(lDate) Then Return Nothing
 
         Return CDate(lDate)
     End Function
 
-    Public Function DateToBRDDate(ByVal pDate As Date)
+    Public Function DateToBRDDate(ByVal pDate As Date) As String
         Dim BRDLetter As Char
         Dim BRDYear As Integer
         Dim BRDDecade As Integer
@@ -171,13 +171,13 @@ Module modMain
         BRDDecade = pDate.Year \ 10
         ' Inverse of the letter decoding. For 2024 the decade 202 minus 135 gives Chr(67), "C".
         ' Only years 2000 to 2259 map to A to Z.
-        BRDLetter = Chr(BRDDecade - &H87)
+        BRDLetter = Chr(BRDDecade - 135)
         BRDYear = pDate.Year - (BRDDecade * 10)
 
         BRDDate = BRDLetter & BRDYear & _
             FixedNaturalNumber(pDate.Month, 2) & FixedNaturalNumber(pDate.Day, 2)
 
-        Return CStr(BRDDate)
+        Return BRDDate
 
     End Function
 
