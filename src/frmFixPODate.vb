@@ -28,11 +28,8 @@ Public Class frmFixPODate
         ' An empty path is treated the same as a missing file.
         Dim inFilepath As String = GetDataPath("dsdefhht.txt")
 
-        Dim clearing As Boolean = False
         Dim pRecord As System.Text.StringBuilder
-        Dim x As String = ""
 
-        clearing = False
         If inFilepath = "" Then
             MsgBox("Unable to locate 'dsdefhht.txt'; Cannot continue.")
             Return
@@ -75,8 +72,6 @@ Public Class frmFixPODate
 
         Dim plist As New clsPOList
         Dim Tr As Integer = -1
-        Dim recordStart As Long = -1
-        Dim recordLen As Integer = 0
         Dim po As clsPOInfo
 
         ' A record ends at CR, LF or the end of the file. With CRLF, the second character meets an
@@ -89,10 +84,6 @@ Public Class frmFixPODate
                     Continue Do
                 Case 10, 13, -1
                     If Len(pRecord.ToString) > 0 Then
-                        clearing = True
-                        recordLen = 0
-                        recordStart = -1
-
                         po = New clsPOInfo(pRecord.ToString)
                         If po.IsValid() Then
                             ' Both ends of the range are inclusive, and the full date and time
@@ -106,7 +97,6 @@ Public Class frmFixPODate
                         pRecord = New System.Text.StringBuilder
                     End If
                 Case Else
-                    recordLen += 1
                     pRecord.Append(Chr(Tr))
             End Select
         Loop

@@ -58,7 +58,6 @@ Public Class frmSearchResults
                 Label = t.PODate & ";" & t.PONumber & ";" & t.Vendor & ";" & t.Dept & ";" & IIf(t.Sent = True, "Sent", "Not Sent")
                 ndx = TreeView1.Nodes.Add(Label)
                 ndx.Tag = t.ID.ToString
-                ndx = Nothing
                 ' Assigning through Item rather than Add means a repeated ID replaces the earlier
                 ' entry instead of throwing, and both nodes then map to the later PO.
                 mDic.Item(t.ID.ToString) = t
@@ -73,21 +72,14 @@ Public Class frmSearchResults
     ''' </summary>
     Private Function UpdateDSTLN(ByVal pUpdateList As List(Of clsPOInfo)) As Integer
         Dim tstr As String
-        Dim tint As Integer
-        Dim tlng As Long
-        Dim Modified As Boolean
         Dim FileName As String
         Dim tsb As Text.StringBuilder
-        Dim DetailLine As String
 
         Dim Valid As Boolean
-
-        Dim ctr As Integer
 
         Dim DetailCtr As Integer = 0
 
         FileName = GetDataPath("dstlnhht.txt")
-        DetailLine = ""
 
         ' Determine the name of the detail file
 
@@ -139,12 +131,8 @@ Public Class frmSearchResults
         End Try
 
 
-        Dim tl As Integer
         tsb = New Text.StringBuilder
         Dim ch As Integer = -1
-        Dim CurPos As Long = -1
-
-        tl = 0
 
         ' Reads one character at a time. NUL characters are dropped and CR, LF or the end of the
         ' file ends a line, so a CRLF pair yields one line and empty lines are not written back.
@@ -161,10 +149,6 @@ Public Class frmSearchResults
                     If Len(tsb.ToString) > 0 Then
 
                         ' This is a new line (not overwrite)
-
-                        Modified = True
-                        tl = 0
-                        CurPos = -1
 
                         Dim tp As New clsPODetail(tsb.ToString)
 
@@ -214,7 +198,6 @@ Public Class frmSearchResults
                     End If
 
                 Case Else
-                    tl = tl + 1
                     tsb.Append(Chr(ch))
 
             End Select
@@ -233,21 +216,14 @@ Public Class frmSearchResults
     ''' </summary>
     Private Function UpdateDSDEF(ByVal pUpdateList As List(Of clsPOInfo)) As Integer
         Dim tstr As String
-        Dim tint As Integer
-        Dim tlng As Long
-        Dim Modified As Boolean
         Dim FileName As String
         Dim tsb As Text.StringBuilder
-        Dim DetailLine As String
 
         Dim Valid As Boolean
-
-        Dim ctr As Integer
 
         Dim DetailCtr As Integer = 0
 
         FileName = GetDataPath("dsdefhht.txt")
-        DetailLine = ""
 
         If FileName = "" Then
             MsgBox("Unable to locate 'dsdefhht.txt'; Cannot continue.")
@@ -293,12 +269,8 @@ Public Class frmSearchResults
         End Try
 
 
-        Dim tl As Integer
         tsb = New Text.StringBuilder
         Dim ch As Integer = -1
-        Dim CurPos As Long = -1
-
-        tl = 0
 
         While Not StreamIn.EndOfStream Or tsb.Length > 0
             ch = StreamIn.Read
@@ -313,10 +285,6 @@ Public Class frmSearchResults
                     If Len(tsb.ToString) > 0 Then
 
                         ' This is a new line (not overwrite)
-
-                        Modified = True
-                        tl = 0
-                        CurPos = -1
 
                         Dim tp As New clsPOInfo(tsb.ToString)
 
@@ -373,7 +341,6 @@ Public Class frmSearchResults
                     End If
 
                 Case Else
-                    tl = tl + 1
                     tsb.Append(Chr(ch))
 
             End Select
