@@ -40,15 +40,15 @@ Public Class frmFixPODate
             Return
         End If
 
-        Dim outFilepath As String = GetDataPath("dsdefhht.txt.tmp")
+        Dim tmpFilepath As String = GetDataPath("dsdefhht.txt.tmp")
         Dim backFilepath As String = GetDataPath("dsdefhht.txt.bak")
 
-        Dim t As System.IO.StreamReader = Nothing
+        Dim reader As System.IO.StreamReader = Nothing
         Try
             ' Leftover .tmp and .bak files are deleted first, because File.Copy and File.Move
             ' throw when the destination exists.
-            If System.IO.File.Exists(outFilepath) Then
-                System.IO.File.Delete(outFilepath)
+            If System.IO.File.Exists(tmpFilepath) Then
+                System.IO.File.Delete(tmpFilepath)
             End If
 
             If System.IO.File.Exists(backFilepath) Then
@@ -57,29 +57,29 @@ Public Class frmFixPODate
 
             ' The backup is taken before the move, so .bak always holds the untouched original.
             System.IO.File.Copy(inFilepath, backFilepath)
-            System.IO.File.Move(inFilepath, outFilepath)
+            System.IO.File.Move(inFilepath, tmpFilepath)
 
-            t = New System.IO.StreamReader(outFilepath, System.Text.Encoding.ASCII)
+            reader = New System.IO.StreamReader(tmpFilepath, System.Text.Encoding.ASCII)
         Catch ex As System.IO.IOException
             ' If the move already happened, the file is moved back so the handheld applications
             ' find it under its usual name.
             If Not System.IO.File.Exists(inFilepath) Then
-                System.IO.File.Move(outFilepath, inFilepath)
+                System.IO.File.Move(tmpFilepath, inFilepath)
             End If
             MsgBox("Cannot access " & inFilepath & ".  Please make sure that all BRdata applications are closed before attempting to reset a PO.")
             Return
         End Try
 
         Dim plist As New clsPOList
-        Dim Tr As Integer = -1
+        Dim ch As Integer = -1
         Dim po As clsPOInfo
 
         ' A record ends at CR, LF or the end of the file. With CRLF, the second character meets an
         ' empty buffer and is skipped, and NUL characters are dropped.
         pRecord = New System.Text.StringBuilder
-        Do Until t.EndOfStream And pRecord.Length = 0
-            Tr = t.Read()
-            Select Case Tr
+        Do Until reader.EndOfStream And pRecord.Length = 0
+            ch = reader.Read()
+            Select Case ch
                 Case 0
                     Continue Do
                 Case 10, 13, -1
@@ -97,13 +97,13 @@ Public Class frmFixPODate
                         pRecord = New System.Text.StringBuilder
                     End If
                 Case Else
-                    pRecord.Append(Chr(Tr))
+                    pRecord.Append(Chr(ch))
             End Select
         Loop
-        t.Close()
+        reader.Close()
 
         ' The file is only read, never rewritten, so moving it back restores it unchanged.
-        System.IO.File.Move(outFilepath, inFilepath)
+        System.IO.File.Move(tmpFilepath, inFilepath)
 
         If plist.Count = 0 Then
             MsgBox("No PO's were found in the selected range.")

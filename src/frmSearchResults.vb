@@ -75,7 +75,7 @@ Public Class frmSearchResults
         Dim FileName As String
         Dim tsb As Text.StringBuilder
 
-        Dim Valid As Boolean
+        Dim Matched As Boolean
 
         Dim DetailCtr As Integer = 0
 
@@ -95,11 +95,11 @@ Public Class frmSearchResults
         End If
 
         Dim InFileName As String
-        Dim OutFileName As String
+        Dim BackFileName As String
 
         InFileName = GetDataPath("dstlnhht.txt.tmp")
 
-        OutFileName = GetDataPath("dstlnhht.txt.bak")
+        BackFileName = GetDataPath("dstlnhht.txt.bak")
 
         Dim StreamIn As System.IO.StreamReader = Nothing
         Dim StreamOut As System.IO.StreamWriter = Nothing
@@ -111,10 +111,10 @@ Public Class frmSearchResults
             If File.Exists(InFileName) = True Then
                 File.Delete(InFileName)
             End If
-            If File.Exists(OutFileName) = True Then
-                File.Delete(OutFileName)
+            If File.Exists(BackFileName) = True Then
+                File.Delete(BackFileName)
             End If
-            System.IO.File.Copy(FileName, OutFileName)
+            System.IO.File.Copy(FileName, BackFileName)
             System.IO.File.Move(FileName, InFileName)
 
             StreamIn = New StreamReader(InFileName, System.Text.Encoding.ASCII)
@@ -155,7 +155,7 @@ Public Class frmSearchResults
                         ' Lines the parser rejects are copied unchanged.
                         If tp.IsValid = True Then
 
-                            Valid = False
+                            Matched = False
 
                             For Each pi As clsPOInfo In pUpdateList
                                 If tp.PODate <> pi.PODate Then
@@ -165,7 +165,7 @@ Public Class frmSearchResults
                                     Continue For
                                 End If
 
-                                Valid = True
+                                Matched = True
                                 tstr = tsb.ToString
                                 Dim tsbx As New System.Text.StringBuilder
                                 ' Mid is 1-based: columns 1-8 are kept, 9-14 hold the date, and
@@ -184,7 +184,7 @@ Public Class frmSearchResults
                                 Exit For
                             Next
                             ' No selected PO matched, so the line goes out as it was read.
-                            If Valid = False Then
+                            If Matched = False Then
                                 StreamOut.WriteLine(tsb.ToString)
                             End If
                         Else
@@ -219,9 +219,9 @@ Public Class frmSearchResults
         Dim FileName As String
         Dim tsb As Text.StringBuilder
 
-        Dim Valid As Boolean
+        Dim Matched As Boolean
 
-        Dim DetailCtr As Integer = 0
+        Dim HeaderCtr As Integer = 0
 
         FileName = GetDataPath("dsdefhht.txt")
 
@@ -237,11 +237,11 @@ Public Class frmSearchResults
         End If
 
         Dim InFileName As String
-        Dim OutFileName As String
+        Dim BackFileName As String
 
         InFileName = GetDataPath("dsdefhht.txt.tmp")
 
-        OutFileName = GetDataPath("dsdefhht.txt.bak")
+        BackFileName = GetDataPath("dsdefhht.txt.bak")
 
         Dim StreamIn As System.IO.StreamReader = Nothing
         Dim StreamOut As System.IO.StreamWriter = Nothing
@@ -251,10 +251,10 @@ Public Class frmSearchResults
             If File.Exists(InFileName) = True Then
                 File.Delete(InFileName)
             End If
-            If File.Exists(OutFileName) = True Then
-                File.Delete(OutFileName)
+            If File.Exists(BackFileName) = True Then
+                File.Delete(BackFileName)
             End If
-            System.IO.File.Copy(FileName, OutFileName)
+            System.IO.File.Copy(FileName, BackFileName)
             System.IO.File.Move(FileName, InFileName)
 
             StreamIn = New StreamReader(InFileName, System.Text.Encoding.ASCII)
@@ -290,7 +290,7 @@ Public Class frmSearchResults
 
                         If tp.IsValid = True Then
 
-                            Valid = False
+                            Matched = False
 
                             For Each pi As clsPOInfo In pUpdateList
                                 If tp.PODate <> pi.PODate Then
@@ -300,7 +300,7 @@ Public Class frmSearchResults
                                     Continue For
                                 End If
 
-                                Valid = True
+                                Matched = True
                                 tstr = tsb.ToString
                                 Dim tsbx As New System.Text.StringBuilder
                                 ' Columns 1-24 are kept, 25-30 hold the date, 31-360 are kept (330
@@ -321,13 +321,13 @@ Public Class frmSearchResults
                                 Else
                                     tsbx.Append(Mid(tstr, 361, 1))
                                 End If
-                                DetailCtr = DetailCtr + 1
+                                HeaderCtr = HeaderCtr + 1
 
                                 tsbx.Append(Mid(tstr, 362))
                                 StreamOut.WriteLine(tsbx.ToString)
                                 Exit For
                             Next
-                            If Valid = False Then
+                            If Matched = False Then
                                 StreamOut.WriteLine(tsb.ToString)
                             End If
                         Else
@@ -350,7 +350,7 @@ Public Class frmSearchResults
         StreamIn.Close()
         StreamOut.Close()
 
-        Return DetailCtr
+        Return HeaderCtr
     End Function
 
     Private Sub TreeView1_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterCheck
@@ -371,7 +371,7 @@ Public Class frmSearchResults
     ''' change mid-update.
     ''' </summary>
     Private Sub cmdUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUpdate.Click
-        Dim tl, tl2 As Integer
+        Dim DetailCtr, HeaderCtr As Integer
         TreeView1.Enabled = False
         chkResetSent.Enabled = False
         chkUpdateDate.Enabled = False
@@ -391,12 +391,12 @@ Public Class frmSearchResults
         Next
 
         ' Update the PO Header file.
-        tl2 = UpdateDSDEF(UpdateList)
+        HeaderCtr = UpdateDSDEF(UpdateList)
 
         ' Now, update the PO Detail File.
-        tl = UpdateDSTLN(UpdateList)
+        DetailCtr = UpdateDSTLN(UpdateList)
 
-        MsgBox(tl2 & " PO Headers Updated;" & ControlChars.CrLf & tl & " Detail Records Updated.")
+        MsgBox(HeaderCtr & " PO Headers Updated;" & ControlChars.CrLf & DetailCtr & " Detail Records Updated.")
 
         TreeView1.Enabled = True
         chkUpdateDate.Enabled = True
@@ -408,7 +408,7 @@ Public Class frmSearchResults
 
         ' The form stays open if either file reported no updates, for example when a file could
         ' not be opened, so the user can retry.
-        If tl2 > 0 And tl > 0 Then
+        If HeaderCtr > 0 And DetailCtr > 0 Then
             Me.Close()
         End If
 
