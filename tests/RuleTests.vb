@@ -1,5 +1,5 @@
 ''' <summary>
-''' The rules that the jobs rest on: the letter-coded date, the two record parsers and ResetPO.INI.
+''' The rules that the forms rest on: the letter-coded date, the two record parsers and ResetPO.INI.
 ''' </summary>
 Public Class RuleTests
     Friend Shared Function Record(ByVal pDate As String, ByVal pNumber As String, ByVal pSent As String) As String

@@ -3,10 +3,10 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' One test a job of ../shared/JOBS.md, through the forms as Main joins them. The data folder is
+''' What the operator does, through the forms as Main joins them. The data folder is
 ''' a temporary one that BRD_ROOT names in a ResetPO.INI beside FixPODate.exe.
 ''' </summary>
-Public Class JobTests
+Public Class FormTests
     Implements IDisposable
     Private Shared ReadOnly Data As String = Path.Combine(Path.GetTempPath(), "FixPODate.Tests")
     Private ReadOnly HeaderFile As String = Path.Combine(Data, "dsdefhht.txt")
